@@ -32,6 +32,9 @@ Public NotInheritable Class MainPage
         'コンテンツがない場合は表示するファイルがないという
         'メッセージを出します
         If myPictureFiles.Count > 0 Then
+            AddHandler myTimer.Tick, AddressOf myTimer_Tick
+            myTimer.Interval = TimeSpan.FromSeconds(2)
+            myTimer.Start()
         Else
             Dim myMessage As New MessageDialog("表示するファイルがありません")
             Await myMessage.ShowAsync()

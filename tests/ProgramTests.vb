@@ -32,4 +32,19 @@ Public Class ProgramTests
             Suspend(program)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PicturesAreShownInTurnAndWrapAfterTheLast()
+        Dim home = Directory.CreateTempSubdirectory().FullName
+        Dim folder = Directory.CreateDirectory(Path.Combine(home, "Pictures", "ageRecords")).FullName
+        For Each name In {"c.png", "a.png", "b.png"}
+            File.WriteAllBytes(Path.Combine(folder, name), {137, 80, 78, 71})
+        Next
+        Using program = Start(home)
+            For Each name In {"a.png", "b.png", "c.png", "a.png"}
+                Assert.Equal(Path.Combine(folder, name), ReadLine(program, 5))
+            Next
+            Suspend(program)
+        End Using
+    End Sub
 End Class
