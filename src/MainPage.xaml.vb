@@ -52,6 +52,7 @@ Public NotInheritable Class MainPage
         Dim stream1 As IRandomAccessStreamWithContentType
         stream1 = Await myPictureFiles(Index).OpenReadAsync()
         BitmapImage1.SetSource(stream1)
+        stream1.Dispose()
         Image1.Source = BitmapImage1
         Index = Index + 1
         If Index >= myPictureFiles.Count Then Index = 0

@@ -122,7 +122,6 @@ Namespace Windows.UI.Xaml.Media.Imaging
         Public Sub SetSource(streamSource As Storage.Streams.IRandomAccessStreamWithContentType)
             Dim file As FileStream = streamSource
             FilePath = file.Name
-            file.Dispose()
         End Sub
     End Class
 End Namespace
@@ -194,6 +193,7 @@ End Namespace
 
 Namespace Windows.Storage.Streams
     Public Interface IRandomAccessStreamWithContentType
+        Inherits IDisposable
     End Interface
 
     Friend Class FileRandomAccessStream
